@@ -999,6 +999,8 @@ Public Class Form1
 
         writeStatistics.WriteLine("Mean Groups per User:" & vbTab & mean1)
         writeStatistics.WriteLine("Sigma Groups per User:" & vbTab & CInt(sigma1))
+        Dim meanGroupsPerUser As Long = mean1
+        Dim sigmaGroupsPerUser As Long = sigma1
         writeStatistics.WriteLine("02" & strLine)
         writeStatistics.WriteLine("Groups:" & vbTab & statistics.nrOfGroups)
         writeStatistics.WriteLine("Groups Security:" & vbTab & statistics.nrOfGroupsSecurity)
@@ -1184,9 +1186,9 @@ Public Class Form1
         writeStatistics.WriteLine("Active users, many memberships:" & vbTab & "> 2sigma")
         For Each key9 As String In statistics.nrOfGroupsPerUserDict.Keys
 
-            ' The threshold is mean1 + 2*sigma1 with the values held at this point. With mean 2
+            ' The threshold is the groups-per-user mean + 2*sigma of section 01. With mean 2
             ' and sigma 1, only counts of 5 or more are listed.
-            If statistics.nrOfGroupsPerUserDict(key9) > mean1 + sigma1 * 2 Then
+            If statistics.nrOfGroupsPerUserDict(key9) > meanGroupsPerUser + sigmaGroupsPerUser * 2 Then
                 writeStatistics.WriteLine(statistics.nrOfGroupsPerUserDict(key9) & vbTab & key9)
             End If
         Next key9
@@ -2800,9 +2802,10 @@ Public Class Form1
     End Function
 
     ''' <summary>
-    ''' Drops a leading minus and reads the bits of the remaining magnitude, lowest first. Examples:
-    ''' 2 gives " global" and 8 gives " universal". The result starts with a space, and is empty
-    ''' when none of bits 1-3 is set.
+    ''' Reads the bits of the value as a 32-bit groupType, lowest first, so the top bit that makes
+    ''' security groups negative does not hide the scope bits. Examples: 2 and -2147483646 give
+    ''' " global", 8 gives " universal". The result starts with a space, and is empty when none of
+    ''' bits 1-3 is set.
     ''' </summary>
     Function decodeGroupScope(ByVal scope As String) As String
 
@@ -2812,11 +2815,7 @@ Public Class Form1
         Dim bits As New BitArray(32, False)
 
         'groupScope is actually the groupType in adsiedit
-        If scope.StartsWith("-") Then
-            scope = scope.Substring(1, scope.Length - 1)
-        End If
-
-        scopeBU = scope ' backup for calculation
+        scopeBU = CLng(scope) And &HFFFFFFFFL ' backup for calculation
         i = 0
         Do
             If scopeBU Mod 2 = 1 Then
@@ -2868,9 +2867,8 @@ Public Class Form1
             output = "security_group"
         End If
 
-        ' Mod keeps the sign in Visual Basic, so an odd negative value gives -1. Only positive odd
-        ' values get the suffix.
-        If typeLo Mod 2 = 1 Then
+        ' Bit value 1 marks a group created by the system, negative values included.
+        If (typeLo And 1) = 1 Then
             output += "_createdbysystem"
         End If
         Return output
