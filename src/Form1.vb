@@ -398,6 +398,18 @@ Public Class Form1
                 ioperatingSystemServicePack = -1
             End If
 
+            If headerDict.ContainsKey("cn") Then
+                icn = headerDict("cn")
+            Else
+                icn = -1
+            End If
+
+            If headerDict.ContainsKey("distinguishedName") Then
+                idistinguishedName = headerDict("distinguishedName")
+            Else
+                idistinguishedName = -1
+            End If
+
         Else
             LogTxtBox.AppendText("ERROR: Wrong header format:" + vbNewLine)
             LogTxtBox.AppendText(line + vbNewLine + vbNewLine)
