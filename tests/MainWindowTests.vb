@@ -52,9 +52,8 @@ Public Class MainWindowTests
 
     Private Shared Function Run(ByVal command As String, ByVal arguments As String) As String
         Using tool As Process = Process.Start(New ProcessStartInfo(command, arguments) With {.UseShellExecute = False, .RedirectStandardOutput = True})
-            Dim output As String = tool.StandardOutput.ReadToEnd()
-            tool.WaitForExit()
-            Return output.Trim()
+            If Not tool.WaitForExit(30000) Then tool.Kill()
+            Return tool.StandardOutput.ReadToEnd().Trim()
         End Using
     End Function
 End Class
