@@ -126,9 +126,12 @@ Friend Module ProgramDriver
                End Sub
     End Function
 
-    ''' <summary>File > Open on csvdeFile, with the dump date left as guessed.</summary>
-    Friend Sub OpenDump(ByVal csvdeFile As String)
-        WithAnswers(AddressOf MainForm.OpenToolStripMenuItem.PerformClick, ChooseFile(csvdeFile), Sub(d) Press(d, "OK"))
+    ''' <summary>
+    ''' File > Open on csvdeFile; next answers the dialog that follows, by default CheckDumpDate with
+    ''' the dump date left as guessed.
+    ''' </summary>
+    Friend Sub OpenDump(ByVal csvdeFile As String, Optional ByVal nextAnswer As Action(Of Form) = Nothing)
+        WithAnswers(AddressOf MainForm.OpenToolStripMenuItem.PerformClick, ChooseFile(csvdeFile), If(nextAnswer, Sub(d) Press(d, "OK")))
     End Sub
 
     Friend Function NewFolder() As String
