@@ -471,6 +471,7 @@ Public Class Form1
 
         Do
             line = objReader.ReadLine()
+
             lineNr = lineNr + 1
 
             'Show progress
@@ -1727,9 +1728,7 @@ Public Class Form1
         whenCreated = convertCSVDEDateStringToDate((lineArray(iwhenCreated)))
         dumpdate = Me.dumpdate
         ' The window keeps objects created on the dump day and the ten days before it. Both dates
-        ' are midnight values and the test is strict, so day D-11 is left out. Users use the
-        ' operator-checked dumpdate; groups, OUs, computers and policies reparse guessForTodayDate
-        ' instead.
+        ' are midnight values and the test is strict, so day D-11 is left out.
         If whenCreated > dumpdate.AddDays(-11) Then
             statistics.nrOfChangemgmtUsers = statistics.nrOfChangemgmtUsers + 1
             If statistics.changemgmtUsers.ContainsKey(whenCreated) Then
@@ -1812,9 +1811,7 @@ Public Class Form1
             'get lastLogonDate
             strLastLogonDate = getLastLogonDateFromTimestamp(lineArray(ilastLogonTimestamp))
             builder.Append(strLastLogonDate + vbTab)
-            ' Last logon age is measured against guessForTodayDate, the largest whenChanged in the
-            ' file, not against the operator-checked dumpdate.
-            strLogonDaysAgo = getLastLogonDaysAgoFromTimestampAndTodayDate((lineArray(ilastLogonTimestamp)), guessForTodayDate)
+            strLogonDaysAgo = getLastLogonDaysAgoFromTimestampAndTodayDate((lineArray(ilastLogonTimestamp)), dumpdate.ToString("yyyyMMdd"))
             builder.Append(strLogonDaysAgo + vbTab)
 
             'add user to sleeping user dictionary
@@ -2596,9 +2593,7 @@ Public Class Form1
 
         'change management
         whenCreated = convertCSVDEDateStringToDate((lineArray(iwhenCreated)))
-        ' Here the reference day comes from guessForTodayDate, not from the operator-corrected
-        ' dumpdate used for users.
-        dumpdate = convertCSVDEDateStringToDate(guessForTodayDate)
+        dumpdate = Me.dumpdate
         If whenCreated > dumpdate.AddDays(-11) Then
             statistics.nrOfChangemgmtGroups = statistics.nrOfChangemgmtGroups + 1
             If statistics.changemgmtGroups.ContainsKey(whenCreated) Then
@@ -2964,7 +2959,7 @@ Public Class Form1
 
         'change management
         whenCreated = convertCSVDEDateStringToDate((lineArray(iwhenCreated)))
-        dumpdate = convertCSVDEDateStringToDate(guessForTodayDate)
+        dumpdate = Me.dumpdate
         If whenCreated > dumpdate.AddDays(-11) Then
             statistics.nrOfChangemgmtOUs = statistics.nrOfChangemgmtOUs + 1
             If statistics.changemgmtOUs.ContainsKey(whenCreated) Then
@@ -3081,7 +3076,7 @@ Public Class Form1
 
         'change management - write GPO's created
         whenCreated = convertCSVDEDateStringToDate((lineArray(iwhenCreated)))
-        dumpdate = convertCSVDEDateStringToDate(guessForTodayDate)
+        dumpdate = Me.dumpdate
         If whenCreated > dumpdate.AddDays(-11) Then
             statistics.nrOfChangemgmtPolicies = statistics.nrOfChangemgmtPolicies + 1
             If statistics.changemgmtPolicies.ContainsKey(whenCreated) Then
@@ -3166,7 +3161,7 @@ Public Class Form1
 
         'change management
         whenCreated = convertCSVDEDateStringToDate((lineArray(iwhenCreated)))
-        dumpdate = convertCSVDEDateStringToDate(guessForTodayDate)
+        dumpdate = Me.dumpdate
         If whenCreated > dumpdate.AddDays(-11) Then
             statistics.nrOfChangemgmtComputers = statistics.nrOfChangemgmtComputers + 1
             If statistics.changemgmtComputers.ContainsKey(whenCreated) Then
@@ -3180,7 +3175,7 @@ Public Class Form1
             'get lastLogonDate
             strLastLogonDate = getLastLogonDateFromTimestamp(lineArray(ilastLogonTimestamp))
             builder.Append(strLastLogonDate + vbTab)
-            strLogonDaysAgo = getLastLogonDaysAgoFromTimestampAndTodayDate((lineArray(ilastLogonTimestamp)), guessForTodayDate)
+            strLogonDaysAgo = getLastLogonDaysAgoFromTimestampAndTodayDate((lineArray(ilastLogonTimestamp)), dumpdate.ToString("yyyyMMdd"))
             builder.Append(strLogonDaysAgo + vbTab)
 
             ' add computer to sleeping computers dict
