@@ -472,6 +472,8 @@ Public Class Form1
         Do
             line = objReader.ReadLine()
 
+            ' Test for null if end-of-file reached
+            If line Is Nothing Then Exit Do
             lineNr = lineNr + 1
 
             'Show progress
@@ -480,9 +482,6 @@ Public Class Form1
             ElseIf (lineNr Mod 100) = 0 Then
                 LogTxtBox.AppendText(".")
             End If
-
-            ' Test for null if end-of-file reached
-            If line Is Nothing Then Exit Do
 
             'Test minimum length of line
             If line.Length < 20 Then
