@@ -1924,8 +1924,8 @@ Public Class Form1
     ''' <summary>
     ''' Drops the first two characters and the last one of the csvde binary value, then reads each
     ''' pair of hex digits as one byte. Bytes 12-15, 16-19 and 20-23 are read as 32-bit values with
-    ''' the highest index first, and bytes 24-25 as a 16-bit value. Example: bytes 01 02 00 00 give
-    ''' 513. The value must hold at least 26 bytes (52 hex digits after stripping) or the array
+    ''' the highest index first, and so are bytes 24-27. Example: bytes 01 02 00 00 give
+    ''' 513. The value must hold at least 28 bytes (56 hex digits after stripping) or the array
     ''' index throws. Input of 3 characters or fewer gives sid_?.
     ''' </summary>
     Function HexStrToDecStr(ByVal strSid As String) As String
@@ -1974,7 +1974,9 @@ Public Class Form1
         temp = (temp * 256) + ascii(21)
         temp = (temp * 256) + ascii(20)
         output += "-" & temp
-        temp = ascii(25)
+        temp = ascii(27)
+        temp = (temp * 256) + ascii(26)
+        temp = (temp * 256) + ascii(25)
         temp = (temp * 256) + ascii(24)
         output += "-" & temp
 

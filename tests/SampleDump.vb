@@ -81,7 +81,7 @@ Friend Module SampleDump
             User("Admin One", "Admins", 500, "512", Ticks(#6/1/2026#), Ticks(#8/1/2026#), "adminCount", "1",
                  "memberOf", "CN=Domain Admins,CN=Users,DC=example,DC=com;CN=Sales,OU=Groups,DC=example,DC=com;CN=All Staff,OU=Groups,DC=example,DC=com;" &
                              "CN=g1,OU=Groups,DC=example,DC=com;CN=g2,OU=Groups,DC=example,DC=com;CN=g3,OU=Groups,DC=example,DC=com"),
-            User("u1042", "Staff", 1110, "512", Ticks(#12/1/2026#), Ticks(#12/9/2026#), "cn", "ksmith", "description", "Smith"),
+            User("u1042", "Staff", 70000, "512", Ticks(#12/1/2026#), Ticks(#12/9/2026#), "cn", "ksmith", "description", "Smith"),
             Group("Domain Admins", "CN=Users", "-2147483646", "CN=Admin One,OU=Admins,DC=example,DC=com"),
             Group("Backup Operators", "CN=Builtin", "-2147483643", "", "description", "pwd holders"),
             Group("Sales", "OU=Groups", "2", "CN=John Smith,OU=Staff,DC=example,DC=com;CN=Admin One,OU=Admins,DC=example,DC=com"),
