@@ -1810,7 +1810,7 @@ Public Class Form1
             'get lastLogonDate
             strLastLogonDate = getLastLogonDateFromTimestamp(lineArray(ilastLogonTimestamp))
             builder.Append(strLastLogonDate + vbTab)
-            strLogonDaysAgo = getLastLogonDaysAgoFromTimestampAndTodayDate((lineArray(ilastLogonTimestamp)), dumpdate.ToString("yyyyMMdd"))
+            strLogonDaysAgo = getLastLogonDaysAgoFromTimestampAndTodayDate((lineArray(ilastLogonTimestamp)), dumpdate)
             builder.Append(strLogonDaysAgo + vbTab)
 
             'add user to sleeping user dictionary
@@ -2035,11 +2035,11 @@ Public Class Form1
     End Function
 
     ''' <summary>
-    ''' Returns whole days between strToday at midnight and the logon moment. TimeSpan.Days
+    ''' Returns whole days between dateToday at midnight and the logon moment. TimeSpan.Days
     ''' truncates toward zero, so a logon later on the dump day itself gives 0, not -1. The day
     ''' count is returned as text and callers convert it back.
     ''' </summary>
-    Function getLastLogonDaysAgoFromTimestampAndTodayDate(ByVal strLastLogon As String, ByVal strToday As String) As String
+    Function getLastLogonDaysAgoFromTimestampAndTodayDate(ByVal strLastLogon As String, ByVal dateToday As Date) As String
 
         Dim highDate As Date
         Dim tempDate As Date
@@ -2051,13 +2051,9 @@ Public Class Form1
         If strLastLogon.Length < 8 Then
             Return ("?_lastlogon")
         End If
-        'adapt code for actual date when script is run
-        If strToday.Length < 8 Then
-            Return (strToday & "<<<error-todaydate")
-        End If
 
         ' Execute conversion
-        todayDate = convertCSVDEDateStringToDate(strToday)
+        todayDate = dateToday
         tempTimespan = New TimeSpan(CType(strLastLogon, Long))
         tempDate = #1/1/1601 12:00:00 AM#
         highDate = tempDate.Add(tempTimespan)
@@ -3176,7 +3172,7 @@ Public Class Form1
             'get lastLogonDate
             strLastLogonDate = getLastLogonDateFromTimestamp(lineArray(ilastLogonTimestamp))
             builder.Append(strLastLogonDate + vbTab)
-            strLogonDaysAgo = getLastLogonDaysAgoFromTimestampAndTodayDate((lineArray(ilastLogonTimestamp)), dumpdate.ToString("yyyyMMdd"))
+            strLogonDaysAgo = getLastLogonDaysAgoFromTimestampAndTodayDate((lineArray(ilastLogonTimestamp)), dumpdate)
             builder.Append(strLogonDaysAgo + vbTab)
 
             ' add computer to sleeping computers dict
