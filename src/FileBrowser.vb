@@ -83,8 +83,8 @@ Public Class FileBrowser
         For Each lineArray In Form1.inputFileArrayList
             currentLine = currentLine + 1
             If searchString1 <> "" Then
-                ' An invalid pattern makes the Regex constructor throw, which ends the search
-                ' before any summary is logged.
+                ' An invalid pattern makes the Regex constructor throw; Go_Click shows the message and
+                ' ends the search before any summary is logged.
                 r1 = New System.Text.RegularExpressions.Regex(searchString1)
             End If
             If searchString2 <> "" Then
@@ -232,7 +232,12 @@ Public Class FileBrowser
             selectObjectAll = True
 
         End If
-        initData()
+        Try
+            initData()
+        Catch ex As ArgumentException
+            MsgBox("ERROR: " & ex.Message)
+            Exit Sub
+        End Try
         initGrid()
 
     End Sub

@@ -39,7 +39,12 @@ Public Class FindPasswords
             LogTextBox1.AppendText("ERROR: Empty search pattern" & vbCrLf)
             Return
         End If
-        pattern = New Regex(TextBox1.Text, RegexOptions.IgnoreCase)
+        Try
+            pattern = New Regex(TextBox1.Text, RegexOptions.IgnoreCase)
+        Catch ex As ArgumentException
+            LogTextBox1.AppendText("ERROR: " & ex.Message & vbCrLf)
+            Return
+        End Try
         outFileName = Form1.control.directoryNameOnly & "\" & Form1.control.fileNameOnly & "_15_passwords" & Form1.control.fileExtensionOnly
         line2File = New System.IO.StreamWriter(outFileName)
         line2File.WriteLine("accountName" & vbTab & "attribute" & vbTab & "value")

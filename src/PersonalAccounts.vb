@@ -194,6 +194,7 @@ Public Class PersonalAccounts
         Else
             MsgBox("ERROR: You need valid list of keywords or names.")
             Me.DialogResult = DialogResult.OK
+            Exit Sub
         End If
         outFileName = Form1.control.directoryNameOnly & "\" & Form1.control.fileNameOnly & "_14_personalaccounts" & Form1.control.fileExtensionOnly
         line2File = New System.IO.StreamWriter(outFileName)

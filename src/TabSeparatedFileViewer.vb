@@ -231,7 +231,12 @@ Public Class TabSeparatedFileViewer
 
         searchString2 = TextBox2.Text
 
-        initData()
+        Try
+            initData()
+        Catch ex As ArgumentException
+            MsgBox("ERROR: " & ex.Message)
+            Exit Sub
+        End Try
         initGrid()
 
     End Sub
@@ -303,7 +308,8 @@ Public Class TabSeparatedFileViewer
 
             'convert search strings to valid regular expression
             If searchString1 <> "" Then
-                ' An invalid pattern makes the Regex constructor throw ArgumentException.
+                ' An invalid pattern makes the Regex constructor throw ArgumentException, which
+                ' Start_Click shows as a message.
                 r1 = New Regex(searchString1)
             End If
             If searchString2 <> "" Then

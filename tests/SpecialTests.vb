@@ -94,15 +94,17 @@ Public Class SpecialTests
 
     <Fact>
     Public Sub PersonalAccountsRunBeforeTheListsGivesAMessage()
+        Dim folder As String = NewFolder()
         Dim messages As New List(Of String)
         RunProgram(Sub()
-                       OpenDump(SampleDump.Write(NewFolder()))
+                       OpenDump(SampleDump.Write(folder))
                        WithAnswers(AddressOf MainForm.PersonalAccountsToolStripMenuItem.PerformClick,
                                    Sub(dialog) DirectCast(dialog, analyzecsvde.PersonalAccounts).Run.PerformClick(),
                                    ReadMessage(messages))
                    End Sub)
 
         Assert.Equal("ERROR: You need valid list of keywords or names.", Assert.Single(messages))
+        Assert.False(File.Exists(Path.Combine(folder, "csvde_14_personalaccounts.txt")))
     End Sub
 
     <Fact>
@@ -118,6 +120,8 @@ Public Class SpecialTests
                                        finder.Run.PerformClick()
                                        finder.TextBox1.Text = ""
                                        finder.Run.PerformClick()
+                                       finder.TextBox1.Text = "pwd("
+                                       finder.Run.PerformClick()
                                        log = finder.LogTextBox1.Text
                                        finder.Finish.PerformClick()
                                    End Sub)
@@ -127,7 +131,7 @@ Public Class SpecialTests
         Assert.Equal({"accountName" & vbTab & "attribute" & vbTab & "value", "Locked User" & vbTab & "description" & vbTab & "password Welcome01"},
                      Report(folder, "15_passwords"))
         Assert.Contains("Users read: 7" & vbCrLf & "Matches written: 1" & vbCrLf, log)
-        Assert.EndsWith("ERROR: Empty search pattern" & vbCrLf, log)
+        Assert.Contains("ERROR: Empty search pattern" & vbCrLf & "ERROR: ", log)
     End Sub
 
     <Fact>

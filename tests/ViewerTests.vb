@@ -8,6 +8,7 @@ Public Class ViewerTests
     Public Sub CurrentInputFileFiltersRowsInMemory()
         Dim folder As String = NewFolder()
         Dim rows As New List(Of String)
+        Dim messages As New List(Of String)
         RunProgram(Sub()
                        OpenDump(SampleDump.Write(folder))
                        WithAnswers(AddressOf MainForm.FileViewerToolStripMenuItem.PerformClick,
@@ -20,11 +21,15 @@ Public Class ViewerTests
                                        For Each row As DataGridViewRow In browser.DataGridView1.Rows
                                            rows.Add(row.Cells(0).Value & "|" & row.Cells(2).Value)
                                        Next
+                                       browser.TextBox1.Text = "Smith("
+                                       browser.Go.PerformClick()
                                        browser.Ok.PerformClick()
-                                   End Sub)
+                                   End Sub,
+                                   ReadMessage(messages))
                    End Sub)
 
         Assert.Equal({"CN=John Smith,OU=Staff,DC=example,DC=com|John Smith", "CN=Admin One,OU=Admins,DC=example,DC=com|Admin One"}, rows)
+        Assert.StartsWith("ERROR: ", Assert.Single(messages))
     End Sub
 
     <Fact>
@@ -41,6 +46,7 @@ Public Class ViewerTests
         File.WriteAllLines(input, {"name" & vbTab & "city" & vbTab & "age", "Anna" & vbTab & "Paris" & vbTab & "31",
                                    "Bert" & vbTab & "Lyon" & vbTab & "45", "x" & vbTab & "y", "Carl" & vbTab & "Paris" & vbTab & "27"})
         Dim grid As New List(Of String)
+        Dim messages As New List(Of String)
         RunProgram(Sub()
                        WithAnswers(AddressOf MainForm.AnyTabseparatedFileToolStripMenuItem.PerformClick,
                                    Sub(dialog)
@@ -56,12 +62,15 @@ Public Class ViewerTests
                                        For Each row As DataGridViewRow In viewer.DataGridView1.Rows
                                            grid.Add(row.Cells(0).Value & "|" & row.Cells(1).Value)
                                        Next
+                                       viewer.TextBox1.Text = "Paris("
+                                       viewer.Start.PerformClick()
                                        viewer.Ok.PerformClick()
                                    End Sub,
-                                   ChooseFile(input))
+                                   ChooseFile(input), ReadMessage(messages))
                    End Sub)
 
         Assert.Equal({"name|age", "Anna|31", "Carl|27"}, grid)
+        Assert.StartsWith("ERROR: ", Assert.Single(messages))
     End Sub
 
     <Fact>
