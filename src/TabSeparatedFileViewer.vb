@@ -69,6 +69,7 @@ Public Class TabSeparatedFileViewer
         If line Is Nothing Then
 
             MsgBox("ERROR: Empty file!")
+            fileReader.Close()
             Exit Sub
         End If
 
@@ -76,12 +77,14 @@ Public Class TabSeparatedFileViewer
         ' for data lines.
         If line.Length < 10 Then
             MsgBox("ERROR: Header line is too short!")
+            fileReader.Close()
             Exit Sub
         End If
 
         ' InStr is 1-based and returns 0 when there is no tab.
         If InStr(line, vbTab) < 1 Then
             MsgBox("ERROR: Header line is not tab separated!")
+            fileReader.Close()
             Exit Sub
         End If
 
@@ -144,8 +147,11 @@ Public Class TabSeparatedFileViewer
             If headerDict.ContainsKey(headerArray(i)) Then
                 ' A repeated header name is stored under the name plus "-" and its index, e.g. a
                 ' second "Name" at index 3 becomes "Name-3", so Add does not throw on the
-                ' duplicate key.
+                ' duplicate key. The three lists show it under that key too.
                 headerDict.Add(headerArray(i) + "-" + CStr(i), i)
+                ListBox1.Items(i + 1) = headerArray(i) + "-" + CStr(i)
+                ListBox2.Items(i + 1) = headerArray(i) + "-" + CStr(i)
+                ListBox3.Items(i + 1) = headerArray(i) + "-" + CStr(i)
             Else
                 headerDict.Add(headerArray(i), i)
             End If
