@@ -2615,7 +2615,7 @@ Public Class Form1
                 'member i of (# of) members
                 builder.Append(memberCount & vbTab)
                 'handle X' members
-                If InStr(lineArray(imember), "X'") <= 0 Then
+                If InStr(member, "X'") <= 0 Then
                     help = getNamefromDN(member) & vbTab
                     builder.Append(help)
                     help = getOUfromDN(member)
