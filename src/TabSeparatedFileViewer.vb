@@ -148,10 +148,11 @@ Public Class TabSeparatedFileViewer
                 ' A repeated header name is stored under the name plus "-" and its index, e.g. a
                 ' second "Name" at index 3 becomes "Name-3", so Add does not throw on the
                 ' duplicate key. The three lists show it under that key too.
-                headerDict.Add(headerArray(i) + "-" + CStr(i), i)
-                ListBox1.Items(i + 1) = headerArray(i) + "-" + CStr(i)
-                ListBox2.Items(i + 1) = headerArray(i) + "-" + CStr(i)
-                ListBox3.Items(i + 1) = headerArray(i) + "-" + CStr(i)
+                Dim repeatedKey As String = headerArray(i) + "-" + CStr(i)
+                headerDict.Add(repeatedKey, i)
+                ListBox1.Items(i + 1) = repeatedKey
+                ListBox2.Items(i + 1) = repeatedKey
+                ListBox3.Items(i + 1) = repeatedKey
             Else
                 headerDict.Add(headerArray(i), i)
             End If
